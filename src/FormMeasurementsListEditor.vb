@@ -172,7 +172,7 @@ Public Class FormMeasurementsListEditor
             ' Adding passes -1, where editing passes the selected row's index.
             Dim f2 As New FormMeasurementEditor(String.Format("{0}{1}", Me.Text, "(追加)"), u, -1)
             Dim dlgRet As DialogResult = f2.ShowDialog()
-            If dlgRet = Windows.Forms.DialogResult.OK Then
+            If dlgRet = System.Windows.Forms.DialogResult.OK Then
                 'OKのときは、一覧に追加する
                 Me.DataGridView1.Rows.Add(New DataGridViewRow())
                 '新しい行
@@ -298,7 +298,7 @@ Public Class FormMeasurementsListEditor
           vbCrLf, "測定種目を削除してよろしいですか？", m.ToString()),
           My.Application.Info.Title,
           MessageBoxButtons.YesNo,
-          MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+          MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
 
                     Me.DataGridView1.Rows.Remove(the_row)
 

@@ -146,12 +146,12 @@ Partial Class FormUsersListEditor
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ButtonCancel As Windows.Forms.Button
-    Friend WithEvents ButtonOK As Windows.Forms.Button
-    Friend WithEvents DataGridView1 As Windows.Forms.DataGridView
-    Friend WithEvents ButtonUP As Windows.Forms.Button
-    Friend WithEvents ButtonDown As Windows.Forms.Button
-    Friend WithEvents ButtonAdd As Windows.Forms.Button
-    Friend WithEvents ButtonEdit As Windows.Forms.Button
-    Friend WithEvents ButtonDelete As Windows.Forms.Button
+    Friend WithEvents ButtonCancel As System.Windows.Forms.Button
+    Friend WithEvents ButtonOK As System.Windows.Forms.Button
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents ButtonUP As System.Windows.Forms.Button
+    Friend WithEvents ButtonDown As System.Windows.Forms.Button
+    Friend WithEvents ButtonAdd As System.Windows.Forms.Button
+    Friend WithEvents ButtonEdit As System.Windows.Forms.Button
+    Friend WithEvents ButtonDelete As System.Windows.Forms.Button
 End Class

@@ -70,17 +70,17 @@ Public Class FormUsersListEditor
                 ' This must be cleared before setting DialogResult. Setting it closes the form and
                 ' fires FormClosing, which would otherwise show the unsaved-changes prompt.
                 Me._Edited = False
-                Me.DialogResult = Windows.Forms.DialogResult.OK
+                Me.DialogResult = System.Windows.Forms.DialogResult.OK
             End If
         Else
             ' Nothing changed, so the caller gets Cancel and should not read UsersListConfirmed.
-            Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         End If
 
     End Sub
 
     Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
     End Sub
 
     ''' <summary>
@@ -89,7 +89,7 @@ Public Class FormUsersListEditor
     ''' </summary>
     Private Sub FormUsersListEditor_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Me._Edited = True Then
-            If MessageBox.Show(String.Format("{1}{0}{2}", ControlChars.NewLine, "変更内容は保存されていません。", "画面を閉じてよろしいですか？"), My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> Windows.Forms.DialogResult.Yes Then
+            If MessageBox.Show(String.Format("{1}{0}{2}", ControlChars.NewLine, "変更内容は保存されていません。", "画面を閉じてよろしいですか？"), My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> System.Windows.Forms.DialogResult.Yes Then
                 e.Cancel = True
             End If
         End If
@@ -107,7 +107,7 @@ Public Class FormUsersListEditor
             ' Passes a snapshot of the current entries. The index is -1 here, whereas the edit
             ' paths pass the selected row's index.
             Dim f As New FormUserEditor(String.Format("{0}{1}", Me.Text, "(追加)"), lst, -1)
-            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 'グリッドへ追加
                 Me.DataGridView1.Rows.Add(New DataGridViewRow)
                 Dim index As Integer = Me.DataGridView1.Rows.Count - 1
@@ -138,7 +138,7 @@ Public Class FormUsersListEditor
                 Next
                 Dim row = Me.DataGridView1.SelectedRows.Item(0)
                 Dim f As New FormUserEditor(String.Format("{0}{1}", Me.Text, "(編集)"), lst, row.Index)
-                If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+                If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                     row.Cells("ID").Value = f.UserConfirmed.UserID
                     row.Cells("Name").Value = f.UserConfirmed.UserName
                     '編集されている
@@ -162,7 +162,7 @@ Public Class FormUsersListEditor
                 Next
                 Dim row = Me.DataGridView1.Rows(e.RowIndex)
                 Dim f As New FormUserEditor(String.Format("{0}{1}", Me.Text, "(編集)"), lst, row.Index)
-                If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+                If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                     row.Cells("ID").Value = f.UserConfirmed.UserID
                     row.Cells("Name").Value = f.UserConfirmed.UserName
                     '編集されている
@@ -180,7 +180,7 @@ Public Class FormUsersListEditor
                 Dim r = Me.DataGridView1.SelectedRows.Item(0)
                 Dim index As Integer = r.Index
                 Dim u = New ClassUser With {.UserID = (r.Cells("ID").Value.ToString), .UserName = (r.Cells("Name").Value.ToString)}
-                If MessageBox.Show(String.Format("{1}{0}{0}{2}", ControlChars.NewLine, "測定者を削除してよろしいですか？", u.ToString), My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                If MessageBox.Show(String.Format("{1}{0}{0}{2}", ControlChars.NewLine, "測定者を削除してよろしいですか？", u.ToString), My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
 
                     Me.DataGridView1.Rows.Remove(r)
 
