@@ -74,6 +74,13 @@ Public Class SerialCommunicationThread
                     e.Result = Nothing : Exit Do
                 End If
 
+                Dim send_req As C_SEND_REQUEST = Nothing
+                If _SendQueue.TryTake(send_req) Then
+                    Call _SerialPort.Write(send_req.Command, 0, send_req.Command.Length)
+                    Call _Thread.ReportProgress(1, send_req)
+                    Call Threading.Thread.Sleep(send_req.Delay_msec)
+                End If
+
                 If _SerialPort.BytesToRead > 0 Then
                     Dim ch As Byte = Convert.ToByte(_SerialPort.ReadByte)
 
