@@ -127,7 +127,7 @@ Namespace Windows.Media.Devices
 
         Public Function SetMediaStreamPropertiesAsync(stream_type As Windows.Media.Capture.MediaStreamType, properties As Windows.Media.MediaProperties.VideoEncodingProperties) As Windows.Foundation.IAsyncAction
             Return Windows.Foundation.AsyncWork.Run(Sub()
-                                                        If Not Formats.Contains(properties) AndAlso Not Formats.Any(Function(f) f.Width = properties.Width AndAlso f.Height = properties.Height) Then
+                                                        If Not Formats.Any(Function(f) f.Width = properties.Width AndAlso f.Height = properties.Height) Then
                                                             Throw New ArgumentException("format not offered by this camera")
                                                         End If
                                                         Chosen(stream_type) = properties
