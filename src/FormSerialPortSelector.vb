@@ -17,7 +17,7 @@ Public Class FormSerialPortSelector
         End If
     End Sub
 
-    Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click, ListBoxPorts.DoubleClick
+    Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
         If Me.ListBoxPorts.SelectedItem IsNot Nothing Then
             Me._SerialPort = New SerialPort(Me.ListBoxPorts.SelectedItem.ToString)
             Me.DialogResult = DialogResult.OK
