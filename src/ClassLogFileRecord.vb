@@ -45,12 +45,12 @@ Public Class ClassLogFileRecord
         If _FileCountMax > 0 AndAlso fi.Exists = False Then
             Try
                 ' This counts every file with FileExt in the folder. With 12 files and a maximum
-                ' of 10, the first two returned are deleted. Delete errors are skipped so the
-                ' record is still written.
+                ' of 10, the first three returned are deleted to make room for the new one. Delete
+                ' errors are skipped so the record is still written.
                 Dim afi() As FileInfo = di.GetFiles(String.Format("*{0}", FileExt), SearchOption.TopDirectoryOnly)
-                If afi.Count > _FileCountMax Then
+                If afi.Count >= _FileCountMax Then
                     Dim ii As Integer
-                    For ii = 0 To afi.Count - FileCountMax - 1 Step 1
+                    For ii = 0 To afi.Count - FileCountMax Step 1
                         afi(ii).Delete()
                     Next
                 End If

@@ -415,6 +415,7 @@ Public Class ControlRecordsSetViewer
                 System.Diagnostics.Process.Start(_RecordsSet.MediaFileName)
             End If
         Catch ex As Exception
+            MessageBox.Show("動画の再生に失敗しました", My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
@@ -436,10 +437,10 @@ Public Class ControlRecordsSetViewer
                 ' Only Panel1 is captured, so the image holds the header fields, the grid and the
                 ' chart but none of the buttons. The grid and chart show just the page currently
                 ' on screen.
-                Dim buffer As New Bitmap(Panel1.Width, Panel1.Height)
-                Panel1.DrawToBitmap(buffer, New Rectangle(0, 0, Panel1.Width, Panel1.Height))
-                buffer.Save(Me.SaveFileDialog1.FileName)
-                buffer.Dispose()
+                Using buffer As New Bitmap(Panel1.Width, Panel1.Height)
+                    Panel1.DrawToBitmap(buffer, New Rectangle(0, 0, Panel1.Width, Panel1.Height))
+                    buffer.Save(Me.SaveFileDialog1.FileName)
+                End Using
 
                 MessageBox.Show("ファイルを保存しました", My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch ex As Exception

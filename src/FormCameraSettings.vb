@@ -84,11 +84,10 @@ Public Class FormCameraSettings
     End Sub
 
     Public Shared Function CreateImage(filename As String) As Image
-        ' The stream is opened read-only and closed after loading, rather than using
-        ' Image.FromFile, so that file lock is not held.
-        Dim fs As FileStream = New FileStream(filename, FileMode.Open, FileAccess.Read)
+        ' The file is read into memory rather than using Image.FromFile, so that no file lock is
+        ' held, and the image keeps its memory stream open for as long as it lives.
+        Dim fs As MemoryStream = New MemoryStream(File.ReadAllBytes(filename))
         Dim bmp As Image = Image.FromStream(fs)
-        fs.Close()
         Return (bmp)
     End Function
 
@@ -108,6 +107,7 @@ Public Class FormCameraSettings
             Try
                 Dim camfile = Await Me.TakeAPicture(Me._CameraSelected)
                 Me.Label1.Text = ""
+                Me.PictureBox1.Image?.Dispose()
                 Me.PictureBox1.Image = FormCameraSettings.CreateImage(camfile)
             Catch ex As Exception
                 Me.Label1.Text = "カメラの起動に失敗しました"
@@ -141,7 +141,7 @@ Public Class FormCameraSettings
                     End If
                 Next
                 '削除
-                For Each _btn As Button In Me.FlowLayoutPanel1.Controls
+                For Each _btn As Button In Me.FlowLayoutPanel1.Controls.Cast(Of Button).ToArray
                     Dim found = False
                     Dim _id = DirectCast(_btn.Tag, CameraDeviceInfo).ID
                     For Each current_device As CameraDeviceInfo In current_devices
@@ -231,119 +231,121 @@ Public Class FormCameraSettings
         End While
         Dim deviceInfoCollection = asyncOperation.GetResults
         For Each devInfo In deviceInfoCollection
-            Dim innerMediaCapture As New MediaCapture()
-            Dim settings As New MediaCaptureInitializationSettings With {
-                .VideoDeviceId = devInfo.Id
-                }
-            Dim initOperation = Await Task.Run(Function() innerMediaCapture.InitializeAsync(settings))
-            While initOperation.Status <> AsyncStatus.Completed
-                Await Task.Delay(10)
-                If initOperation.Status = AsyncStatus.Error Or initOperation.Status = AsyncStatus.Canceled Then
-                    Throw New Exception
-                End If
-            End While
+            Using innerMediaCapture As New MediaCapture()
+                Dim settings As New MediaCaptureInitializationSettings With {
+                    .VideoDeviceId = devInfo.Id
+                    }
+                Dim initOperation = Await Task.Run(Function() innerMediaCapture.InitializeAsync(settings))
+                While initOperation.Status <> AsyncStatus.Completed
+                    Await Task.Delay(10)
+                    If initOperation.Status = AsyncStatus.Error Or initOperation.Status = AsyncStatus.Canceled Then
+                        Throw New Exception
+                    End If
+                End While
 
-            ' Initialising a MediaCapture for every device happens on each refresh tick, so one
-            ' failing device fails the whole refresh.
-            Dim props = innerMediaCapture.VideoDeviceController.GetAvailableMediaStreamProperties(MediaStreamType.VideoRecord)
-            '設定可能なイメージフォーマットのリストを作成する
-            If props.Count > 0 Then
-                Dim ps As New List(Of VideoEncodingProperties)
-                For Each prop As VideoEncodingProperties In props
-                    ps.Add(prop)
-                Next
-                Dim cdi As New CameraDeviceInfo(devInfo.Id, devInfo.Name, ps, 0)
-                result.Add(cdi)
-            End If
+                ' Initialising a MediaCapture for every device happens on each refresh tick, so one
+                ' failing device fails the whole refresh.
+                Dim props = innerMediaCapture.VideoDeviceController.GetAvailableMediaStreamProperties(MediaStreamType.VideoRecord)
+                '設定可能なイメージフォーマットのリストを作成する
+                If props.Count > 0 Then
+                    Dim ps As New List(Of VideoEncodingProperties)
+                    For Each prop As VideoEncodingProperties In props
+                        ps.Add(prop)
+                    Next
+                    Dim cdi As New CameraDeviceInfo(devInfo.Id, devInfo.Name, ps, 0)
+                    result.Add(cdi)
+                End If
+            End Using
         Next
 
         Return result
     End Function
 
     Private Async Function TakeAPicture(camera As CameraDeviceInfo) As Task(Of String)
-        Dim mc As New MediaCapture()
-        Dim settings As New MediaCaptureInitializationSettings With {
-            .VideoDeviceId = camera.ID
-            }
-        Dim init1 = Await Task.Run(Function() mc.InitializeAsync(settings))
-        While init1.Status <> AsyncStatus.Completed
-            Await Task.Delay(10)
-            If init1.Status = AsyncStatus.Error Or init1.Status = AsyncStatus.Canceled Then
-                Throw New Exception
-            End If
-        End While
-        ' The format is read from _CameraSelected, not from the camera argument. It is a
-        ' VideoRecord entry, applied here to the Photo stream.
-        Dim init2 = Await Task.Run(Function() mc.VideoDeviceController.SetMediaStreamPropertiesAsync(MediaStreamType.Photo, Me._CameraSelected.EncodingPropertiesList.Item(Me._CameraSelected.EncodingPropertiesIndex)))
-        While init2.Status <> AsyncStatus.Completed
-            Await Task.Delay(10)
-            If init2.Status = AsyncStatus.Error Or init2.Status = AsyncStatus.Canceled Then
-                Throw New Exception
-            End If
-        End While
-        Dim init3 = Await Task.Run(Function() StorageLibrary.GetLibraryAsync(KnownLibraryId.Pictures))
-        While init3.Status <> AsyncStatus.Completed
-            Await Task.Delay(10)
-            If init3.Status = AsyncStatus.Error Or init3.Status = AsyncStatus.Canceled Then
-                Throw New Exception
-            End If
-        End While
-        Dim savefolder = init3.GetResults
-        ' Every snapshot reuses one file name in the Pictures library. ReplaceExisting overwrites
-        ' the previous frame.
-        Dim init4 = Await Task.Run(Function() savefolder.SaveFolder.CreateFileAsync("rbjm_temp.jpg", CreationCollisionOption.ReplaceExisting))
-        While init4.Status <> AsyncStatus.Completed
-            Await Task.Delay(10)
-            If init4.Status = AsyncStatus.Error Or init4.Status = AsyncStatus.Canceled Then
-                Throw New Exception
-            End If
-        End While
-        Dim savefile = init4.GetResults
+        Using mc As New MediaCapture()
+            Dim settings As New MediaCaptureInitializationSettings With {
+                .VideoDeviceId = camera.ID
+                }
+            Dim init1 = Await Task.Run(Function() mc.InitializeAsync(settings))
+            While init1.Status <> AsyncStatus.Completed
+                Await Task.Delay(10)
+                If init1.Status = AsyncStatus.Error Or init1.Status = AsyncStatus.Canceled Then
+                    Throw New Exception
+                End If
+            End While
+            ' The format is read from the camera argument. It is a VideoRecord entry, applied here to
+            ' the Photo stream.
+            Dim init2 = Await Task.Run(Function() mc.VideoDeviceController.SetMediaStreamPropertiesAsync(MediaStreamType.Photo, camera.EncodingPropertiesList.Item(camera.EncodingPropertiesIndex)))
+            While init2.Status <> AsyncStatus.Completed
+                Await Task.Delay(10)
+                If init2.Status = AsyncStatus.Error Or init2.Status = AsyncStatus.Canceled Then
+                    Throw New Exception
+                End If
+            End While
+            Dim init3 = Await Task.Run(Function() StorageLibrary.GetLibraryAsync(KnownLibraryId.Pictures))
+            While init3.Status <> AsyncStatus.Completed
+                Await Task.Delay(10)
+                If init3.Status = AsyncStatus.Error Or init3.Status = AsyncStatus.Canceled Then
+                    Throw New Exception
+                End If
+            End While
+            Dim savefolder = init3.GetResults
+            ' Every snapshot reuses one file name in the Pictures library. ReplaceExisting overwrites
+            ' the previous frame.
+            Dim init4 = Await Task.Run(Function() savefolder.SaveFolder.CreateFileAsync("rbjm_temp.jpg", CreationCollisionOption.ReplaceExisting))
+            While init4.Status <> AsyncStatus.Completed
+                Await Task.Delay(10)
+                If init4.Status = AsyncStatus.Error Or init4.Status = AsyncStatus.Canceled Then
+                    Throw New Exception
+                End If
+            End While
+            Dim savefile = init4.GetResults
 
-        Using sm As New InMemoryRandomAccessStream
-            ' The photo is captured as JPEG into memory first. It is then decoded and transcoded
-            ' into the file, and FlushAsync does the actual write.
-            Dim init5 = Await Task.Run(Function() mc.CapturePhotoToStreamAsync(ImageEncodingProperties.CreateJpeg(), sm))
-            While init5.Status <> AsyncStatus.Completed
-                Await Task.Delay(10)
-                If init5.Status = AsyncStatus.Error Or init5.Status = AsyncStatus.Canceled Then
-                    Throw New Exception
-                End If
-            End While
-            Dim init6 = Await Task.Run(Function() savefile.OpenAsync(FileAccessMode.ReadWrite))
-            While init6.Status <> AsyncStatus.Completed
-                Await Task.Delay(10)
-                If init6.Status = AsyncStatus.Error Or init6.Status = AsyncStatus.Canceled Then
-                    Throw New Exception
-                End If
-            End While
-            Dim sf = init6.GetResults
-            Using sf
-                Dim init7 = Await Task.Run(Function() BitmapDecoder.CreateAsync(sm))
-                While init7.Status <> AsyncStatus.Completed
+            Using sm As New InMemoryRandomAccessStream
+                ' The photo is captured as JPEG into memory first. It is then decoded and transcoded
+                ' into the file, and FlushAsync does the actual write.
+                Dim init5 = Await Task.Run(Function() mc.CapturePhotoToStreamAsync(ImageEncodingProperties.CreateJpeg(), sm))
+                While init5.Status <> AsyncStatus.Completed
                     Await Task.Delay(10)
-                    If init7.Status = AsyncStatus.Error Or init7.Status = AsyncStatus.Canceled Then
+                    If init5.Status = AsyncStatus.Error Or init5.Status = AsyncStatus.Canceled Then
                         Throw New Exception
                     End If
                 End While
-                Dim decoder = init7.GetResults
-                Dim init8 = Await Task.Run(Function() BitmapEncoder.CreateForTranscodingAsync(sf, decoder))
-                While init8.Status <> AsyncStatus.Completed
+                Dim init6 = Await Task.Run(Function() savefile.OpenAsync(FileAccessMode.ReadWrite))
+                While init6.Status <> AsyncStatus.Completed
                     Await Task.Delay(10)
-                    If init8.Status = AsyncStatus.Error Or init8.Status = AsyncStatus.Canceled Then
+                    If init6.Status = AsyncStatus.Error Or init6.Status = AsyncStatus.Canceled Then
                         Throw New Exception
                     End If
                 End While
-                Dim encoder = init8.GetResults
-                Dim init9 = Await Task.Run(Function() encoder.FlushAsync())
-                While init9.Status <> AsyncStatus.Completed
-                    Await Task.Delay(10)
-                    If init9.Status = AsyncStatus.Error Or init9.Status = AsyncStatus.Canceled Then
-                        Throw New Exception
-                    End If
-                End While
+                Dim sf = init6.GetResults
+                Using sf
+                    Dim init7 = Await Task.Run(Function() BitmapDecoder.CreateAsync(sm))
+                    While init7.Status <> AsyncStatus.Completed
+                        Await Task.Delay(10)
+                        If init7.Status = AsyncStatus.Error Or init7.Status = AsyncStatus.Canceled Then
+                            Throw New Exception
+                        End If
+                    End While
+                    Dim decoder = init7.GetResults
+                    Dim init8 = Await Task.Run(Function() BitmapEncoder.CreateForTranscodingAsync(sf, decoder))
+                    While init8.Status <> AsyncStatus.Completed
+                        Await Task.Delay(10)
+                        If init8.Status = AsyncStatus.Error Or init8.Status = AsyncStatus.Canceled Then
+                            Throw New Exception
+                        End If
+                    End While
+                    Dim encoder = init8.GetResults
+                    Dim init9 = Await Task.Run(Function() encoder.FlushAsync())
+                    While init9.Status <> AsyncStatus.Completed
+                        Await Task.Delay(10)
+                        If init9.Status = AsyncStatus.Error Or init9.Status = AsyncStatus.Canceled Then
+                            Throw New Exception
+                        End If
+                    End While
+                End Using
             End Using
+            Return savefile.Path
         End Using
-        Return savefile.Path
     End Function
 End Class

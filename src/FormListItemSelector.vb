@@ -64,6 +64,7 @@ Public Class FormListItemSelector
         'フローパネルからボタンを除去
         FlowLayoutPanel1.Controls.Clear()
         ' Emptied too so that IndexOf in the click handler finds only buttons of the new list.
+        _Buttons.ForEach(Sub(old) old.Dispose())
         _Buttons.Clear()
 
         'ボタンの作成

@@ -397,6 +397,8 @@ Public Class FormMain
                     End If
             End Select
         Next
+        ' A "Result" line must carry the grounding and flight times, else it is rejected.
+        If str_comment = "Result" And (str_ground = "" Or str_flight = "") Then is_good_record = False
         If is_good_record Then
 
             Dim records As New List(Of String)
@@ -464,8 +466,7 @@ Public Class FormMain
                         Me._FormMeasures.Add(FormMeasure)
                         FormMeasure.Show()
                     End If
-                    ' The grounding and flight digits are read as decimal integers. A "Result"
-                    ' line is expected to carry both fields.
+                    ' The grounding and flight digits are read as decimal integers.
                     Dim record As New ClassRecord(time_now, Convert.ToInt32(str_ground), Convert.ToInt32(str_flight))
                     ' Only the last session in _FormMeasures takes jumps. Earlier entries stay
                     ' only until their FormClosed handler removes them.
@@ -1197,6 +1198,8 @@ Public Class FormMain
                                                     End If
                                                 Catch ex3 As Exception
                                                 End Try
+                                            Else
+                                                MessageBox.Show("ファイルの保存に失敗しました", My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                             End If
                                         End Sub
                 )
@@ -1251,6 +1254,8 @@ Public Class FormMain
                                                     End If
                                                 Catch ex3 As Exception
                                                 End Try
+                                            Else
+                                                MessageBox.Show("ファイルの保存に失敗しました", My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                             End If
                                         End Sub
                 )

@@ -104,5 +104,6 @@ Public Class FormMediaRecording
 
     Private Sub FormMediaRecording_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Me.Finish(Nothing)
+        Me._MediaCapture.Dispose()
     End Sub
 End Class

@@ -161,14 +161,15 @@ Public Class FormRecordsSetsViewer
     Private Sub DataGridView1_SortCompare(sender As Object, e As DataGridViewSortCompareEventArgs) Handles DataGridView1.SortCompare
         Dim col_name As String = e.Column.Name
         Select Case col_name
-            Case "回数", "ばね係数", "跳躍高さ[cm]"
+            Case "回数", "ばね係数", "跳躍高さ[cm]", "RJ指数"
                 Try
                     Dim double1 As Double = Convert.ToDouble(e.CellValue1)
                     Dim double2 As Double = Convert.ToDouble(e.CellValue2)
 
-                    ' Equal values give 1 and never 0.
                     If double1 - double2 < 0 Then
                         e.SortResult = -1
+                    ElseIf double1 = double2 Then
+                        e.SortResult = 0
                     Else
                         e.SortResult = 1
                     End If

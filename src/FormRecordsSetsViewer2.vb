@@ -167,7 +167,7 @@ Public Class FormRecordsSetsViewer2
 
         Select Case e.Column.Name
 
-            Case "回数", "ばね係数", "跳躍高さ[cm]"
+            Case "回数", "ばね係数", "跳躍高さ[cm]", "RJ指数"
 
                 ' A "-" placeholder cannot be converted and throws, so that comparison falls back
                 ' to the default string order.
@@ -176,6 +176,8 @@ Public Class FormRecordsSetsViewer2
                     Dim d1 As Double = Convert.ToDouble(e.CellValue2)
                     If d0 - d1 < 0 Then
                         e.SortResult = -1
+                    ElseIf d0 = d1 Then
+                        e.SortResult = 0
                     Else
                         e.SortResult = 1
                     End If

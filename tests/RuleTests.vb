@@ -31,6 +31,7 @@ Public Class RuleTests
         Assert.False(parse("1|ab|Result|2x|5|3" & vbCrLf))
         Assert.False(parse("1|ab|Result|2|5x|3" & vbCrLf))
         Assert.False(parse("1|ab|Result|2|5|3|" & vbCrLf))
+        Assert.False(parse("1|ab|Result" & vbCrLf))
         Assert.False(parse("1" & vbCrLf))
         CloseMain(main)
 
@@ -185,7 +186,7 @@ Public Class RuleTests
             record.RecordTime = New DateTime(2026, 5, 6, hour, 0, 0)
             record.Write()
         Next
-        Assert.Equal(4, Directory.GetFiles(Path.Combine(TempFolder, "Log"), "*.csv").Length)
+        Assert.Equal(3, Directory.GetFiles(Path.Combine(TempFolder, "Log"), "*.csv").Length)
         Assert.True(File.Exists(Path.Combine(TempFolder, "Log", "P_20260506_11.csv")))
 
         record.FileNameFormat = ""

@@ -147,6 +147,7 @@ Namespace Windows.Media.Capture
     End Class
 
     Public Class MediaCapture
+        Implements IDisposable
         ''' <summary>The stand-in cameras by ID.</summary>
         Friend Shared ReadOnly Cameras As New Dictionary(Of String, String) From {{"standin-camera-0", "Stand-in Camera"}}
         Private _Name As String
@@ -222,6 +223,12 @@ Namespace Windows.Media.Capture
                                                         _Recording.Wait()
                                                     End Sub)
         End Function
+
+        ''' <summary>Lets the camera go: a recording still running ends, and the capture can't be used again.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _StopRequested = True
+            _Name = Nothing
+        End Sub
     End Class
 End Namespace
 
