@@ -32,7 +32,7 @@ Public Class FormMain
     Private WithEvents _FormRecordsSetsViewer As FormRecordsSetsViewer
     Private WithEvents _FormMediaRecording As FormMediaRecording
     Private WithEvents _FormCameraDeviceSelector As FormCameraSettings
-    Private _MediaCaputureModeSelected As MediaCaptureMode
+    Private _MediaCaptureModeSelected As MediaCaptureMode
     Private _CameraDevice As CameraDeviceInfo = Nothing
     Private WithEvents _FormMeasurementSelector As FormListItemSelector
     Private _MeasurementsList As New List(Of ClassMeasurement)
@@ -81,7 +81,7 @@ Public Class FormMain
         '---------------------------------------------------------------------------------
         '   アプリケーションのデータ保存先パスを決定
         '---------------------------------------------------------------------------------
-        _ApplicationDataFolderPath = $"{Environment.GetFolderPath(Environment.SpecialFolder.Personal)}\{"リバウンドジャンプ測定器"}"
+        _ApplicationDataFolderPath = $"{Environment.GetFolderPath(Environment.SpecialFolder.Personal)}\リバウンドジャンプ測定器"
 
         '---------------------------------------------------------------------------------
         '   測定種目定義ファイルを読み込み
@@ -93,7 +93,7 @@ Public Class FormMain
         Try
             Me._MeasurementsList.AddRange(
                 measurements_list_file.Load(
-                    $"{_ApplicationDataFolderPath}\{"Settings"}\{"measurements.csv"}"
+                    $"{_ApplicationDataFolderPath}\Settings\measurements.csv"
                 )
             )
         Catch ex_FileNotFound As IO.FileNotFoundException
@@ -109,7 +109,7 @@ Public Class FormMain
                 ' user has to repair is never overwritten. A failed save is ignored and the
                 ' defaults still apply for this run.
                 measurements_list_file.SaveAs(
-                    $"{_ApplicationDataFolderPath}\{"Settings"}\{"measurements.csv"}",
+                    $"{_ApplicationDataFolderPath}\Settings\measurements.csv",
                     Me._DefaultMeasurements
                 )
             Catch ex As Exception
@@ -123,7 +123,7 @@ Public Class FormMain
         Catch ex_ArgumentException As ArgumentException
             MessageBox.Show(String.Format("{1}{0}{2}{0}{3}", vbCrLf, "測定種目定義ファイルが不正です。", "測定種目名に以下の文字は使用できません。", ClassMeasurement.InvalidChars_String), My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Me._MeasurementsList.AddRange(Me._DefaultMeasurements)
-        Catch ex_IndexOfRange As IndexOutOfRangeException
+        Catch ex_IndexOutOfRange As IndexOutOfRangeException
             MessageBox.Show(String.Format("{1}{0}{2}{3}", vbCrLf, "測定種目定義ファイルが不正です。", ClassMeasurementsListFile.MaximumMeasurementsCount.ToString, "種目を越える登録はできません。"), My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Me._MeasurementsList.AddRange(Me._DefaultMeasurements)
         Catch ex As Exception
@@ -146,7 +146,7 @@ Public Class FormMain
         Try
             Me._UsersList.AddRange(
                 users_list_file.Load(
-                    $"{_ApplicationDataFolderPath}\{"Settings"}\{"users.csv"}"
+                    $"{_ApplicationDataFolderPath}\Settings\users.csv"
                 )
             )
         Catch ex_FileNotFound As IO.FileNotFoundException
@@ -159,7 +159,7 @@ Public Class FormMain
             '---------------------------------------------------------------------------------
             Try
                 users_list_file.SaveAs(
-                    $"{_ApplicationDataFolderPath}\{"Settings"}\{"users.csv"}",
+                    $"{_ApplicationDataFolderPath}\Settings\users.csv",
                     Me._DefaultUsers
                 )
             Catch ex As Exception
@@ -173,7 +173,7 @@ Public Class FormMain
         Catch ex_ArgumentException As ArgumentException
             MessageBox.Show(String.Format("{1}{0}{2}{0}{3}", vbCrLf, "測定者定義ファイルが不正です。", "測定者IDと測定者名に以下の文字は使用できません。", ClassUser.InvalidChars_String), My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Me._UsersList.AddRange(Me._DefaultUsers)
-        Catch ex_IndexOfRange As IndexOutOfRangeException
+        Catch ex_IndexOutOfRange As IndexOutOfRangeException
             MessageBox.Show(String.Format("{1}{0}{2}{3}", vbCrLf, "測定者定義ファイルが不正です。", ClassUsersListFile.MaximumUsersCount.ToString, "名を越える登録はできません。"), My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Me._UsersList.AddRange(Me._DefaultUsers)
         Catch ex As Exception
@@ -196,7 +196,7 @@ Public Class FormMain
         '---------------------------------------------------------------------------------
         '   [ファイルを開く]の選択ダイアログ設定
         '---------------------------------------------------------------------------------
-        Me.FolderBrowserDialog1.SelectedPath = $"{Me._ApplicationDataFolderPath}\{"Records"}"
+        Me.FolderBrowserDialog1.SelectedPath = $"{Me._ApplicationDataFolderPath}\Records"
         Me.FolderBrowserDialog1.ShowNewFolderButton = False
 
         '---------------------------------------------------------------------------------
@@ -440,11 +440,11 @@ Public Class FormMain
                         Me._FormMediaRecording.MdiParent = Me
                         Me._FormMediaRecording.Show()
                     End If
-                    Dim FormMeasure As New FormMeasure("測定中", Now, Me._UsersList(Me.UserIndexSelected), Me._MeasurementsList(Me.MeasurementIndexSelected))
-                    AddHandler FormMeasure.FormClosed, AddressOf _FormMeasure_FormClosed
-                    FormMeasure.MdiParent = Me
-                    Me._FormMeasures.Add(FormMeasure)
-                    FormMeasure.Show()
+                    Dim form_measure As New FormMeasure("測定中", Now, Me._UsersList(Me.UserIndexSelected), Me._MeasurementsList(Me.MeasurementIndexSelected))
+                    AddHandler form_measure.FormClosed, AddressOf _FormMeasure_FormClosed
+                    form_measure.MdiParent = Me
+                    Me._FormMeasures.Add(form_measure)
+                    form_measure.Show()
 
                 Case "Result"
                     ' If "Ready" was missed, a session is opened here so that a "Result" always
@@ -460,11 +460,11 @@ Public Class FormMain
                             Me._FormMediaRecording.MdiParent = Me
                             Me._FormMediaRecording.Show()
                         End If
-                        Dim FormMeasure As New FormMeasure("測定中", Now, Me._UsersList(Me.UserIndexSelected), Me._MeasurementsList(Me.MeasurementIndexSelected))
-                        AddHandler FormMeasure.FormClosed, AddressOf _FormMeasure_FormClosed
-                        FormMeasure.MdiParent = Me
-                        Me._FormMeasures.Add(FormMeasure)
-                        FormMeasure.Show()
+                        Dim form_measure As New FormMeasure("測定中", Now, Me._UsersList(Me.UserIndexSelected), Me._MeasurementsList(Me.MeasurementIndexSelected))
+                        AddHandler form_measure.FormClosed, AddressOf _FormMeasure_FormClosed
+                        form_measure.MdiParent = Me
+                        Me._FormMeasures.Add(form_measure)
+                        form_measure.Show()
                     End If
                     ' The grounding and flight digits are read as decimal integers.
                     Dim record As New ClassRecord(time_now, Convert.ToInt32(str_ground), Convert.ToInt32(str_flight))
@@ -656,15 +656,14 @@ Public Class FormMain
                 Dim file As New IO.FileInfo(FileName)
                 If file.Exists Then
                     Try
-                        Dim utf8 As Encoding = Encoding.UTF8
-                        Using sr As New IO.StreamReader(file.FullName, utf8)
+                        Using sr As New IO.StreamReader(file.FullName, Encoding.UTF8)
                             Dim contents As String = sr.ReadToEnd
                             Dim record_set As New ClassRecordsSet(contents) With {
                                 .FileName = file.FullName
                             }
-                            Dim FormViewer As New FormRecordsSetViewer(record_set)
-                            FormViewer.MdiParent = Me
-                            FormViewer.Show()
+                            Dim form_viewer As New FormRecordsSetViewer(record_set)
+                            form_viewer.MdiParent = Me
+                            form_viewer.Show()
                         End Using
                     Catch ex As Exception
                     End Try
@@ -694,7 +693,7 @@ Public Class FormMain
     ''' <summary>
     ''' A click stops a running link, and otherwise opens the port selector again.
     ''' </summary>
-    Private Sub LabelCommunicationStatus_DoubleClick(sender As Object, e As EventArgs) Handles LabelCommunicationStatus.Click
+    Private Sub LabelCommunicationStatus_Click(sender As Object, e As EventArgs) Handles LabelCommunicationStatus.Click
         If Me._SerialCommunicationThread IsNot Nothing AndAlso Me._SerialCommunicationThread.IsBusy = True Then
             Me._SerialCommunicationThread.Stop()
         Else
@@ -703,7 +702,7 @@ Public Class FormMain
     End Sub
 
 
-    Private Sub LabelPortName_DoubleClick(sender As Object, e As EventArgs) Handles LabelPortName.Click
+    Private Sub LabelPortName_Click(sender As Object, e As EventArgs) Handles LabelPortName.Click
         If Me._SerialCommunicationThread IsNot Nothing AndAlso Me._SerialCommunicationThread.IsBusy = True Then
             Me._SerialCommunicationThread.Stop()
         Else
@@ -749,13 +748,13 @@ Public Class FormMain
     End Sub
 
 
-    Private Sub _FormMeasurementSelector_SelectedIndexChanged(index_selectes As Integer) Handles _FormMeasurementSelector.SelectedIndexChanged
+    Private Sub _FormMeasurementSelector_SelectedIndexChanged(index_selected As Integer) Handles _FormMeasurementSelector.SelectedIndexChanged
 
-        Me.MeasurementIndexSelected = index_selectes
+        Me.MeasurementIndexSelected = index_selected
 
     End Sub
 
-    Private Sub _FormMweasurementSelector_Closed(sender As Object, e As EventArgs) Handles _FormMeasurementSelector.Closed
+    Private Sub _FormMeasurementSelector_Closed(sender As Object, e As EventArgs) Handles _FormMeasurementSelector.Closed
 
         Try
             ' The reference is cleared so that the next request builds a new selector.
@@ -789,8 +788,8 @@ Public Class FormMain
 
             ' A failed save keeps the edited list in memory for this run only.
             Try
-                Dim user_list_file As New ClassMeasurementsListFile()
-                user_list_file.SaveAs($"{_ApplicationDataFolderPath}\{"Settings"}\{"measurements.csv"}", Me._MeasurementsList)
+                Dim measurements_list_file As New ClassMeasurementsListFile()
+                measurements_list_file.SaveAs($"{_ApplicationDataFolderPath}\Settings\measurements.csv", Me._MeasurementsList)
             Catch ex As Exception
                 MessageBox.Show(String.Format("{1}{0}{2}{0}{3}", vbCrLf, "測定種目定義ファイルの保存に失敗しました。", "他のアプリケーションで開いている場合は閉じてから", "やり直してください。"), My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
@@ -836,9 +835,9 @@ Public Class FormMain
 
     End Sub
 
-    Private Sub _FormUserSelector_SelectedIndexChanged(index_selectes As Integer) Handles _FormUserSelector.SelectedIndexChanged
+    Private Sub _FormUserSelector_SelectedIndexChanged(index_selected As Integer) Handles _FormUserSelector.SelectedIndexChanged
 
-        Me.UserIndexSelected = index_selectes
+        Me.UserIndexSelected = index_selected
 
     End Sub
 
@@ -858,7 +857,7 @@ Public Class FormMain
         If editor.ShowDialog = DialogResult.OK Then
             Me._UsersList.Clear()
             Me._UsersList.AddRange(editor.UsersListConfirmed)
-            Me._ComboUsers.Items.Clear()
+            Me.ComboUsers.Items.Clear()
             For Each user As ClassUser In Me._UsersList
                 ComboUsers.Items.Add(user.ToString)
             Next
@@ -870,8 +869,8 @@ Public Class FormMain
             End If
 
             Try
-                Dim user_list_file As New ClassUsersListFile()
-                user_list_file.SaveAs($"{_ApplicationDataFolderPath}\{"Settings"}\{"users.csv"}", Me._UsersList)
+                Dim users_list_file As New ClassUsersListFile()
+                users_list_file.SaveAs($"{_ApplicationDataFolderPath}\Settings\users.csv", Me._UsersList)
             Catch ex As Exception
                 MessageBox.Show(String.Format("{1}{0}{2}{0}{3}", vbCrLf, "測定者定義ファイルの保存に失敗しました。", "他のアプリケーションで開いている場合は閉じてから", "やり直してください。"), My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
@@ -885,11 +884,11 @@ Public Class FormMain
 #Region "ツール/ビデオモード"
     Private Property MediaCaptureModeSelected As MediaCaptureMode
         Set(value As MediaCaptureMode)
-            Me._MediaCaputureModeSelected = value
+            Me._MediaCaptureModeSelected = value
             Me.ComboMediaCaptureMode.SelectedIndex = value
         End Set
         Get
-            Return Me._MediaCaputureModeSelected
+            Return Me._MediaCaptureModeSelected
         End Get
     End Property
 
@@ -924,7 +923,7 @@ Public Class FormMain
                         '---------------------------------------------------------------------------------
                         '   元に戻す
                         '---------------------------------------------------------------------------------
-                        ComboMediaCaptureMode.SelectedIndex = 0
+                        ComboMediaCaptureMode.SelectedIndex = MediaCaptureMode.Manual
                         '---------------------------------------------------------------------------------
                         '   マニュアルのボタンを押せれば、カメラ調整が出来る
                         '---------------------------------------------------------------------------------
@@ -1059,17 +1058,17 @@ Public Class FormMain
 
     Private Sub _FormMeasure_FormClosed(sender As Object, e As FormClosedEventArgs)
 
-        Dim FormMeasure As FormMeasure = CType(sender, FormMeasure)
+        Dim form_measure As FormMeasure = CType(sender, FormMeasure)
         ' A session with no jumps is not saved, and its recording window is closed without
         ' StopRecording, so no media file name is linked to a record.
-        If FormMeasure.RecordsSet.Records.Count > 0 Then
-            Dim records_set As ClassRecordsSet = FormMeasure.RecordsSet
+        If form_measure.RecordsSet.Records.Count > 0 Then
+            Dim records_set As ClassRecordsSet = form_measure.RecordsSet
             ' The file path is
             ' Records\<yyyyMMdd>\<yyyyMMdd_HHmmss>_<measurement>_<UserID>_<UserName>.csv under the
             ' data folder, built from the session's start time. For example a session for the
             ' default user becomes "..._ID01_UserName01.csv". Changing this pattern affects the
             ' rename handlers, which rebuild the same string.
-            Dim file_name As String = $"{_ApplicationDataFolderPath}\{"Records"}\{records_set.Time.ToString("yyyyMMdd")}\{records_set.Time.ToString("yyyyMMdd_HHmmss")}_{records_set.Measurement}_{records_set.User.UserID}_{records_set.User.UserName}.csv"
+            Dim file_name As String = $"{_ApplicationDataFolderPath}\Records\{records_set.Time.ToString("yyyyMMdd")}\{records_set.Time.ToString("yyyyMMdd_HHmmss")}_{records_set.Measurement}_{records_set.User.UserID}_{records_set.User.UserName}.csv"
             records_set.FileName = file_name
             If Me._FormMediaRecording IsNot Nothing Then
                 ' The recording is stopped under the session's media file name before the record
@@ -1088,7 +1087,7 @@ Public Class FormMain
             Me._FormRecordsSetsViewer.Entry(records_set, True)
             Dim text_file As New ClassTextFile With {
                     .FileName = file_name,
-                    .Contents = FormMeasure.RecordsSet.ToString
+                    .Contents = form_measure.RecordsSet.ToString
             }
             Me._RecordFileWriter.Write(
                                     New List(Of ClassFileWriter.I_WRITE_DATA) From {text_file},
@@ -1103,8 +1102,8 @@ Public Class FormMain
         ' Removing the form here keeps _FormMeasures.Last pointing at the session that is still
         ' open.
         Try
-            Me._FormMeasures.Remove(FormMeasure)
-            FormMeasure.Dispose()
+            Me._FormMeasures.Remove(form_measure)
+            form_measure.Dispose()
         Catch ex As Exception
 
         End Try
@@ -1159,7 +1158,7 @@ Public Class FormMain
             Dim media_file_name As String = record_set.MediaFileName
 
             record_set.Measurement = new_measurement
-            Dim file_name As String = $"{_ApplicationDataFolderPath}\{"Records"}\{record_set.Time.ToString("yyyyMMdd")}\{record_set.Time.ToString("yyyyMMdd_HHmmss")}_{record_set.Measurement}_{record_set.User.UserID}_{record_set.User.UserName}.csv"
+            Dim file_name As String = $"{_ApplicationDataFolderPath}\Records\{record_set.Time.ToString("yyyyMMdd")}\{record_set.Time.ToString("yyyyMMdd_HHmmss")}_{record_set.Measurement}_{record_set.User.UserID}_{record_set.User.UserName}.csv"
             '---------------------------------------------------------------------------------
             '   新しいファイル名がこれまでのファイル名と異なっているならリネームする
             '---------------------------------------------------------------------------------
@@ -1218,7 +1217,7 @@ Public Class FormMain
             Dim media_file_name As String = record_set.MediaFileName
 
             record_set.User = new_user
-            Dim file_name As String = $"{_ApplicationDataFolderPath}\{"Records"}\{record_set.Time.ToString("yyyyMMdd")}\{record_set.Time.ToString("yyyyMMdd_HHmmss")}_{record_set.Measurement}_{record_set.User.UserID}_{record_set.User.UserName}.csv"
+            Dim file_name As String = $"{_ApplicationDataFolderPath}\Records\{record_set.Time.ToString("yyyyMMdd")}\{record_set.Time.ToString("yyyyMMdd_HHmmss")}_{record_set.Measurement}_{record_set.User.UserID}_{record_set.User.UserName}.csv"
             '---------------------------------------------------------------------------------
             '   新しいファイル名がこれまでのファイル名と異なっているならリネームする
             '---------------------------------------------------------------------------------
@@ -1268,9 +1267,9 @@ Public Class FormMain
 
     Private Sub _FormRecordsSetsViewer_RecordsSet_DoubleClicked(records_set As ClassRecordsSet) Handles _FormRecordsSetsViewer.RecordsSet_DoubleClicked
 
-        Dim FormViewer As New FormRecordsSetViewer(records_set)
-        FormViewer.MdiParent = Me
-        FormViewer.Show()
+        Dim form_viewer As New FormRecordsSetViewer(records_set)
+        form_viewer.MdiParent = Me
+        form_viewer.Show()
 
     End Sub
 
@@ -1386,11 +1385,11 @@ Public Class FormMain
             ' before the session opens.
             System.Threading.Thread.Sleep(1000)
         End If
-        Dim FormMeasure As New FormMeasure("測定中", Now, Me._UsersList(Me.UserIndexSelected), Me._MeasurementsList(Me._MeasurementIndexSelected))
-        AddHandler FormMeasure.FormClosed, AddressOf _FormMeasure_FormClosed
-        FormMeasure.MdiParent = Me
-        Me._FormMeasures.Add(FormMeasure)
-        FormMeasure.Show()
+        Dim form_measure As New FormMeasure("測定中", Now, Me._UsersList(Me.UserIndexSelected), Me._MeasurementsList(Me._MeasurementIndexSelected))
+        AddHandler form_measure.FormClosed, AddressOf _FormMeasure_FormClosed
+        form_measure.MdiParent = Me
+        Me._FormMeasures.Add(form_measure)
+        form_measure.Show()
     End Sub
 
     Private Sub DebugEntry(record_time As Date, grounding_time As Integer, flight_time As Integer)
@@ -1406,11 +1405,11 @@ Public Class FormMain
                 Me._FormMediaRecording.Show()
                 System.Threading.Thread.Sleep(1000)
             End If
-            Dim FormMeasure As New FormMeasure("測定中", Now, Me._UsersList(Me.UserIndexSelected), Me._MeasurementsList(Me._MeasurementIndexSelected))
-            AddHandler FormMeasure.FormClosed, AddressOf _FormMeasure_FormClosed
-            FormMeasure.MdiParent = Me
-            Me._FormMeasures.Add(FormMeasure)
-            FormMeasure.Show()
+            Dim form_measure As New FormMeasure("測定中", Now, Me._UsersList(Me.UserIndexSelected), Me._MeasurementsList(Me._MeasurementIndexSelected))
+            AddHandler form_measure.FormClosed, AddressOf _FormMeasure_FormClosed
+            form_measure.MdiParent = Me
+            Me._FormMeasures.Add(form_measure)
+            form_measure.Show()
         End If
         Dim record As New ClassRecord(record_time, grounding_time, flight_time)
         Me._FormMeasures.Last.Activate()
