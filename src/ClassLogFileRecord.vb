@@ -34,21 +34,20 @@ Public Class ClassLogFileRecord
         End If
 
         '// ファイルが存在するか調べる.
-        Dim b_exists As Boolean = False
-        ' b_exists is True only when the file is not there yet, and only then is RecordTitle
-        ' written.
+        Dim b_new_file As Boolean = False
+        ' RecordTitle is written only into a file that is not there yet.
         If fi.Exists = False Then
-            b_exists = True
+            b_new_file = True
         End If
 
         '// ファイル数を制限する.
-        If _FileCountMax > 0 AndAlso fi.Exists = False Then
+        If FileCountMax > 0 AndAlso fi.Exists = False Then
             Try
                 ' This counts every file with FileExt in the folder. With 12 files and a maximum
                 ' of 10, the first three returned are deleted to make room for the new one. Delete
                 ' errors are skipped so the record is still written.
                 Dim afi() As FileInfo = di.GetFiles(String.Format("*{0}", FileExt), SearchOption.TopDirectoryOnly)
-                If afi.Count >= _FileCountMax Then
+                If afi.Count >= FileCountMax Then
                     Dim ii As Integer
                     For ii = 0 To afi.Count - FileCountMax Step 1
                         afi(ii).Delete()
@@ -61,12 +60,12 @@ Public Class ClassLogFileRecord
 
         '// ファイル書き込み
         Using sw As New StreamWriter(fi.FullName, True, Encoding.UTF8)
-            If Not String.IsNullOrEmpty(_RecordTitle) Then
-                If b_exists Then
+            If Not String.IsNullOrEmpty(RecordTitle) Then
+                If b_new_file Then
                     sw.Write(RecordTitle)
                 End If
             End If
-            sw.Write(_RecordString)
+            sw.Write(RecordString)
         End Using
     End Sub
 

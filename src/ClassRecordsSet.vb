@@ -59,7 +59,7 @@ Public Class ClassRecordsSet
     End Property
 
     ''' <summary>今回の測定で最も高いばね係数</summary>
-    Public ReadOnly Property SplingModules_Max As Double
+    Public ReadOnly Property SpringModulus_Max As Double
         Get
             Dim sm As Double = 0
             For Each record As ClassRecord In Me.Records
@@ -92,7 +92,7 @@ Public Class ClassRecordsSet
 
         ' Splitting on both CR and LF and dropping empty entries treats CRLF as one break and
         ' skips blank lines.
-        Dim lines() As String = str_records.Split(New Char() {Chr(13), Chr(10)}, StringSplitOptions.RemoveEmptyEntries)
+        Dim lines() As String = str_records.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         If lines.Count < 4 Then Throw New Exception()
 
         Dim index As Integer = 0

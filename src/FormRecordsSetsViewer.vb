@@ -201,7 +201,7 @@ Public Class FormRecordsSetsViewer
 
         ' A maximum of zero or less is shown as "-". For example, 1.234 shows as "1.23" here, as
         ' "1.2" for height and as "1.234" for RJ指数.
-        d = records_set.SplingModules_Max
+        d = records_set.SpringModulus_Max
         grid.Rows(row_index).Cells("ばね係数").Value = If(d > 0, d.ToString("0.00"), "-")
 
         d = records_set.Height_cm_Max

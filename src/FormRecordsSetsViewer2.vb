@@ -212,7 +212,7 @@ Public Class FormRecordsSetsViewer2
         grid.Rows(index).Cells("測定者").Value = records_set.User.ToString
         grid.Rows(index).Cells("回数").Value = records_set.Records.Count.ToString
 
-        Dim sm As Double = records_set.SplingModules_Max
+        Dim sm As Double = records_set.SpringModulus_Max
         ' A maximum of 0 means no positive value, as with an empty set, and shows as "-";
         ' otherwise 2.5 shows as "2.50".
         grid.Rows(index).Cells("ばね係数").Value = If(sm > 0, sm.ToString("0.00"), "-")

@@ -65,7 +65,6 @@ Public Class SerialCommunicationThread
 
     Private Sub _Thread_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _Thread.DoWork
         Dim lst_buffer As New List(Of Byte)
-        Dim last_sent_time As DateTime = DateTime.MinValue
         Dim last_received_time As DateTime = DateTime.MinValue
 
         Do
@@ -84,9 +83,6 @@ Public Class SerialCommunicationThread
                 If _SerialPort.BytesToRead > 0 Then
                     Dim ch As Byte = Convert.ToByte(_SerialPort.ReadByte)
 
-                    If lst_buffer.Count = 0 Then
-                        last_sent_time = Now()
-                    End If
                     last_received_time = Now()
                     Call lst_buffer.Add(ch)
 
