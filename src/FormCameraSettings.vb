@@ -77,7 +77,7 @@ Public Class FormCameraSettings
         Me.DialogResult = DialogResult.Cancel
     End Sub
 
-    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FormCameraSettings_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' A tick already awaiting a capture still finishes, but it sees this flag next time and
         ' stops.
         Me._ClosePending = True
@@ -86,9 +86,7 @@ Public Class FormCameraSettings
     Public Shared Function CreateImage(filename As String) As Image
         ' The file is read into memory rather than using Image.FromFile, so that no file lock is
         ' held, and the image keeps its memory stream open for as long as it lives.
-        Dim fs As MemoryStream = New MemoryStream(File.ReadAllBytes(filename))
-        Dim bmp As Image = Image.FromStream(fs)
-        Return (bmp)
+        Return Image.FromStream(New MemoryStream(File.ReadAllBytes(filename)))
     End Function
 
     Private Async Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
@@ -262,90 +260,90 @@ Public Class FormCameraSettings
     End Function
 
     Private Async Function TakeAPicture(camera As CameraDeviceInfo) As Task(Of String)
-        Using mc As New MediaCapture()
+        Using capture As New MediaCapture()
             Dim settings As New MediaCaptureInitializationSettings With {
                 .VideoDeviceId = camera.ID
                 }
-            Dim init1 = Await Task.Run(Function() mc.InitializeAsync(settings))
-            While init1.Status <> AsyncStatus.Completed
+            Dim initOperation = Await Task.Run(Function() capture.InitializeAsync(settings))
+            While initOperation.Status <> AsyncStatus.Completed
                 Await Task.Delay(10)
-                If init1.Status = AsyncStatus.Error Or init1.Status = AsyncStatus.Canceled Then
+                If initOperation.Status = AsyncStatus.Error Or initOperation.Status = AsyncStatus.Canceled Then
                     Throw New Exception
                 End If
             End While
             ' The format is read from the camera argument. It is a VideoRecord entry, applied here to
             ' the Photo stream.
-            Dim init2 = Await Task.Run(Function() mc.VideoDeviceController.SetMediaStreamPropertiesAsync(MediaStreamType.Photo, camera.EncodingPropertiesList.Item(camera.EncodingPropertiesIndex)))
-            While init2.Status <> AsyncStatus.Completed
+            Dim formatOperation = Await Task.Run(Function() capture.VideoDeviceController.SetMediaStreamPropertiesAsync(MediaStreamType.Photo, camera.EncodingPropertiesList.Item(camera.EncodingPropertiesIndex)))
+            While formatOperation.Status <> AsyncStatus.Completed
                 Await Task.Delay(10)
-                If init2.Status = AsyncStatus.Error Or init2.Status = AsyncStatus.Canceled Then
+                If formatOperation.Status = AsyncStatus.Error Or formatOperation.Status = AsyncStatus.Canceled Then
                     Throw New Exception
                 End If
             End While
-            Dim init3 = Await Task.Run(Function() StorageLibrary.GetLibraryAsync(KnownLibraryId.Pictures))
-            While init3.Status <> AsyncStatus.Completed
+            Dim libraryOperation = Await Task.Run(Function() StorageLibrary.GetLibraryAsync(KnownLibraryId.Pictures))
+            While libraryOperation.Status <> AsyncStatus.Completed
                 Await Task.Delay(10)
-                If init3.Status = AsyncStatus.Error Or init3.Status = AsyncStatus.Canceled Then
+                If libraryOperation.Status = AsyncStatus.Error Or libraryOperation.Status = AsyncStatus.Canceled Then
                     Throw New Exception
                 End If
             End While
-            Dim savefolder = init3.GetResults
+            Dim picturesLibrary = libraryOperation.GetResults
             ' Every snapshot reuses one file name in the Pictures library. ReplaceExisting overwrites
             ' the previous frame.
-            Dim init4 = Await Task.Run(Function() savefolder.SaveFolder.CreateFileAsync("rbjm_temp.jpg", CreationCollisionOption.ReplaceExisting))
-            While init4.Status <> AsyncStatus.Completed
+            Dim createFileOperation = Await Task.Run(Function() picturesLibrary.SaveFolder.CreateFileAsync("rbjm_temp.jpg", CreationCollisionOption.ReplaceExisting))
+            While createFileOperation.Status <> AsyncStatus.Completed
                 Await Task.Delay(10)
-                If init4.Status = AsyncStatus.Error Or init4.Status = AsyncStatus.Canceled Then
+                If createFileOperation.Status = AsyncStatus.Error Or createFileOperation.Status = AsyncStatus.Canceled Then
                     Throw New Exception
                 End If
             End While
-            Dim savefile = init4.GetResults
+            Dim pictureFile = createFileOperation.GetResults
 
-            Using sm As New InMemoryRandomAccessStream
+            Using photoStream As New InMemoryRandomAccessStream
                 ' The photo is captured as JPEG into memory first. It is then decoded and transcoded
                 ' into the file, and FlushAsync does the actual write.
-                Dim init5 = Await Task.Run(Function() mc.CapturePhotoToStreamAsync(ImageEncodingProperties.CreateJpeg(), sm))
-                While init5.Status <> AsyncStatus.Completed
+                Dim captureOperation = Await Task.Run(Function() capture.CapturePhotoToStreamAsync(ImageEncodingProperties.CreateJpeg(), photoStream))
+                While captureOperation.Status <> AsyncStatus.Completed
                     Await Task.Delay(10)
-                    If init5.Status = AsyncStatus.Error Or init5.Status = AsyncStatus.Canceled Then
+                    If captureOperation.Status = AsyncStatus.Error Or captureOperation.Status = AsyncStatus.Canceled Then
                         Throw New Exception
                     End If
                 End While
-                Dim init6 = Await Task.Run(Function() savefile.OpenAsync(FileAccessMode.ReadWrite))
-                While init6.Status <> AsyncStatus.Completed
+                Dim openOperation = Await Task.Run(Function() pictureFile.OpenAsync(FileAccessMode.ReadWrite))
+                While openOperation.Status <> AsyncStatus.Completed
                     Await Task.Delay(10)
-                    If init6.Status = AsyncStatus.Error Or init6.Status = AsyncStatus.Canceled Then
+                    If openOperation.Status = AsyncStatus.Error Or openOperation.Status = AsyncStatus.Canceled Then
                         Throw New Exception
                     End If
                 End While
-                Dim sf = init6.GetResults
-                Using sf
-                    Dim init7 = Await Task.Run(Function() BitmapDecoder.CreateAsync(sm))
-                    While init7.Status <> AsyncStatus.Completed
+                Dim outputStream = openOperation.GetResults
+                Using outputStream
+                    Dim decoderOperation = Await Task.Run(Function() BitmapDecoder.CreateAsync(photoStream))
+                    While decoderOperation.Status <> AsyncStatus.Completed
                         Await Task.Delay(10)
-                        If init7.Status = AsyncStatus.Error Or init7.Status = AsyncStatus.Canceled Then
+                        If decoderOperation.Status = AsyncStatus.Error Or decoderOperation.Status = AsyncStatus.Canceled Then
                             Throw New Exception
                         End If
                     End While
-                    Dim decoder = init7.GetResults
-                    Dim init8 = Await Task.Run(Function() BitmapEncoder.CreateForTranscodingAsync(sf, decoder))
-                    While init8.Status <> AsyncStatus.Completed
+                    Dim decoder = decoderOperation.GetResults
+                    Dim encoderOperation = Await Task.Run(Function() BitmapEncoder.CreateForTranscodingAsync(outputStream, decoder))
+                    While encoderOperation.Status <> AsyncStatus.Completed
                         Await Task.Delay(10)
-                        If init8.Status = AsyncStatus.Error Or init8.Status = AsyncStatus.Canceled Then
+                        If encoderOperation.Status = AsyncStatus.Error Or encoderOperation.Status = AsyncStatus.Canceled Then
                             Throw New Exception
                         End If
                     End While
-                    Dim encoder = init8.GetResults
-                    Dim init9 = Await Task.Run(Function() encoder.FlushAsync())
-                    While init9.Status <> AsyncStatus.Completed
+                    Dim encoder = encoderOperation.GetResults
+                    Dim flushOperation = Await Task.Run(Function() encoder.FlushAsync())
+                    While flushOperation.Status <> AsyncStatus.Completed
                         Await Task.Delay(10)
-                        If init9.Status = AsyncStatus.Error Or init9.Status = AsyncStatus.Canceled Then
+                        If flushOperation.Status = AsyncStatus.Error Or flushOperation.Status = AsyncStatus.Canceled Then
                             Throw New Exception
                         End If
                     End While
                 End Using
             End Using
-            Return savefile.Path
+            Return pictureFile.Path
         End Using
     End Function
 End Class
