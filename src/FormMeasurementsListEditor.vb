@@ -31,7 +31,7 @@ Public Class FormMeasurementsListEditor
 
         InitGrid(Me.DataGridView1)
 
-        ShowUsers(Me.DataGridView1, measurements_list)
+        ShowMeasurements(Me.DataGridView1, measurements_list)
 
     End Sub
 
@@ -63,10 +63,10 @@ Public Class FormMeasurementsListEditor
 
     End Sub
 
-    Private Sub ShowUsers(ByVal grid As DataGridView, ByVal measurements_list As List(Of ClassMeasurement))
+    Private Sub ShowMeasurements(ByVal grid As DataGridView, ByVal measurements_list As List(Of ClassMeasurement))
 
         ' 一覧をDataGridViewに表示する。
-        For Each u As ClassMeasurement In measurements_list
+        For Each measurement As ClassMeasurement In measurements_list
             ' Row headers are 1-based: index 0 shows "1".
             grid.Rows.Add(New DataGridViewRow())
 
@@ -77,7 +77,7 @@ Public Class FormMeasurementsListEditor
             grid.Rows(new_row_index).HeaderCell.Value = (new_row_index + 1).ToString()
 
             ' 測定種目名
-            grid.Rows(new_row_index).Cells("Name").Value = u.MeasurementName
+            grid.Rows(new_row_index).Cells("Name").Value = measurement.MeasurementName
 
         Next
 
@@ -161,17 +161,17 @@ Public Class FormMeasurementsListEditor
 
             ' The current names are copied from the grid each time, so the editor sees unconfirmed
             ' changes too.
-            Dim u As New List(Of ClassMeasurement)
+            Dim measurements_list As New List(Of ClassMeasurement)
 
             For Each row As DataGridViewRow In Me.DataGridView1.Rows
-                u.Add(New ClassMeasurement With {
+                measurements_list.Add(New ClassMeasurement With {
             .MeasurementName = row.Cells("Name").Value.ToString()
           })
             Next
 
             ' Adding passes -1, where editing passes the selected row's index.
-            Dim f2 As New FormMeasurementEditor(String.Format("{0}{1}", Me.Text, "(追加)"), u, -1)
-            Dim dlgRet As DialogResult = f2.ShowDialog()
+            Dim editor As New FormMeasurementEditor(String.Format("{0}{1}", Me.Text, "(追加)"), measurements_list, -1)
+            Dim dlgRet As DialogResult = editor.ShowDialog()
             If dlgRet = System.Windows.Forms.DialogResult.OK Then
                 'OKのときは、一覧に追加する
                 Me.DataGridView1.Rows.Add(New DataGridViewRow())
@@ -180,7 +180,7 @@ Public Class FormMeasurementsListEditor
                 '行見出し
                 Me.DataGridView1.Rows(new_row_index).HeaderCell.Value = (new_row_index + 1).ToString()
                 '登録した測定種目
-                Me.DataGridView1.Rows(new_row_index).Cells("Name").Value = f2.MeasurementConfirmed.MeasurementName
+                Me.DataGridView1.Rows(new_row_index).Cells("Name").Value = editor.MeasurementConfirmed.MeasurementName
                 ' 行を選択
                 Me.DataGridView1.Rows(new_row_index).Selected = True
 
@@ -188,8 +188,8 @@ Public Class FormMeasurementsListEditor
             End If
             ' A form shown with ShowDialog is not disposed on close. MeasurementConfirmed must be
             ' read before this.
-            f2.Dispose()
-            f2 = Nothing
+            editor.Dispose()
+            editor = Nothing
         Else
             ' 登録可能数を超えた場合、
 
@@ -212,26 +212,26 @@ Public Class FormMeasurementsListEditor
             If Me.DataGridView1.SelectedRows.Count > 0 Then
                 ' 行選択されている場合、
 
-                Dim u As New List(Of ClassMeasurement)
+                Dim measurements_list As New List(Of ClassMeasurement)
 
                 For Each row As DataGridViewRow In Me.DataGridView1.Rows
-                    u.Add(New ClassMeasurement With {
+                    measurements_list.Add(New ClassMeasurement With {
                 .MeasurementName = row.Cells("Name").Value.ToString()
               })
                 Next
 
                 Dim row_selected As DataGridViewRow = Me.DataGridView1.SelectedRows.Item(0)
 
-                Dim f2 As New FormMeasurementEditor(String.Format("{0}{1}", Me.Text, "(編集)"), u, row_selected.Index)
-                Dim dlgRet As DialogResult = f2.ShowDialog()
+                Dim editor As New FormMeasurementEditor(String.Format("{0}{1}", Me.Text, "(編集)"), measurements_list, row_selected.Index)
+                Dim dlgRet As DialogResult = editor.ShowDialog()
                 If dlgRet = DialogResult.OK Then
                     'OKのときは、選択している行を更新する
-                    row_selected.Cells("Name").Value = f2.MeasurementConfirmed.MeasurementName
+                    row_selected.Cells("Name").Value = editor.MeasurementConfirmed.MeasurementName
 
                     _Edited = True
                 End If
-                f2.Dispose()
-                f2 = Nothing
+                editor.Dispose()
+                editor = Nothing
 
             End If
         End If
@@ -250,26 +250,26 @@ Public Class FormMeasurementsListEditor
             If e.RowIndex >= 0 Then
                 ' 行選択されている場合、
 
-                Dim u As New List(Of ClassMeasurement)
+                Dim measurements_list As New List(Of ClassMeasurement)
 
                 For Each row As DataGridViewRow In Me.DataGridView1.Rows
-                    u.Add(New ClassMeasurement With {
+                    measurements_list.Add(New ClassMeasurement With {
             .MeasurementName = row.Cells("Name").Value.ToString()
           })
                 Next
 
                 Dim row_selected As DataGridViewRow = Me.DataGridView1.SelectedRows.Item(0)
 
-                Dim f2 As New FormMeasurementEditor(String.Format("{0}{1}", Me.Text, "(編集)"), u, row_selected.Index)
-                Dim dlgRet As DialogResult = f2.ShowDialog()
+                Dim editor As New FormMeasurementEditor(String.Format("{0}{1}", Me.Text, "(編集)"), measurements_list, row_selected.Index)
+                Dim dlgRet As DialogResult = editor.ShowDialog()
                 If dlgRet = DialogResult.OK Then
                     'OKのときは、選択している行を更新する
-                    row_selected.Cells("Name").Value = f2.MeasurementConfirmed.MeasurementName
+                    row_selected.Cells("Name").Value = editor.MeasurementConfirmed.MeasurementName
 
                     _Edited = True
                 End If
-                f2.Dispose()
-                f2 = Nothing
+                editor.Dispose()
+                editor = Nothing
 
             End If
         End If

@@ -235,10 +235,10 @@ Public Class FormUsersListEditor
                 Dim index As Integer = r.Index
                 ' The last row cannot move down.
                 If index < Me.DataGridView1.Rows.Count - 1 Then
-                    Dim r_up = Me.DataGridView1.Rows(index + 1)
+                    Dim r_down = Me.DataGridView1.Rows(index + 1)
 
                     Dim u1 = New ClassUser With {.UserID = (r.Cells("ID").Value.ToString), .UserName = (r.Cells("Name").Value.ToString)}
-                    Dim u2 = New ClassUser With {.UserID = (r_up.Cells("ID").Value.ToString), .UserName = (r_up.Cells("Name").Value.ToString)}
+                    Dim u2 = New ClassUser With {.UserID = (r_down.Cells("ID").Value.ToString), .UserName = (r_down.Cells("Name").Value.ToString)}
 
                     Me.DataGridView1.Rows(index + 1).Cells("ID").Value = u1.UserID
                     Me.DataGridView1.Rows(index + 1).Cells("Name").Value = u1.UserName
