@@ -15,7 +15,7 @@ Public Class ControlRecordsSetViewer
 
     Private _RecordsSet As ClassRecordsSet
     ''' <summary>
-    ''' Rule: when there are more than 10 records this stays between 0 and Count - 10, so every page
+    ''' When there are more than 10 records this stays between 0 and Count - 10, so every page
     ''' shows exactly 10 rows. Otherwise it is 0.
     ''' </summary>
     Private _IndexOfFirstRecordShown As Integer = 0

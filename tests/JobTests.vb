@@ -15,7 +15,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub Job01_StartWritesTheDefaultListsAndReadsThemBack()
+    Public Sub StartWritesTheDefaultListsAndReadsThemBack()
         Dim main As FormMain = StartMain()
         Assert.Equal(6, main.ComboMeasurements.Items.Count)
         Assert.Equal("ID01 UserName01", main.ComboUsers.Text)
@@ -29,7 +29,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_ConnectsToThePortChosenAndAClickStopsTheLink()
+    Public Sub ConnectsToThePortChosenAndAClickStopsTheLink()
         Using device As New PtyDevice
             Dim main As FormMain = StartMain(device.PortName)
             Assert.True(Pump(Function() main.LabelPortName.Text = device.PortName))
@@ -43,7 +43,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_LogsGoodLinesAndMalformedLinesApart()
+    Public Sub LogsGoodLinesAndMalformedLinesApart()
         Using device As New PtyDevice
             Dim main As FormMain = StartMain(device.PortName)
             Assert.True(Pump(Function() main.LabelPortName.Text = device.PortName))
@@ -61,7 +61,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_ReadyResultsFinishedMakeASavedSession()
+    Public Sub ReadyResultsFinishedMakeASavedSession()
         Using device As New PtyDevice
             Dim main As FormMain = StartMain(device.PortName)
             Assert.True(Pump(Function() main.LabelPortName.Text = device.PortName))
@@ -85,7 +85,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_ASetIsBrowsedTenJumpsAPage()
+    Public Sub ASetIsBrowsedTenJumpsAPage()
         Dim form As New FormRecordsSetViewer(SampleSet(23))
         form.Show()
         Dim view As ControlRecordsSetViewer = form.Controls.OfType(Of ControlRecordsSetViewer).Single
@@ -126,7 +126,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_CheckedSessionsAreRelabelledOrDeleted()
+    Public Sub CheckedSessionsAreRelabelledOrDeleted()
         Dim main As FormMain = StartMain()
         ReceiveSession(main)
         Assert.True(Pump(Function() FilesUnder("Records", "*.csv").Length = 1))
@@ -152,7 +152,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_TheUserChosenInTheSelectorNamesTheNextSession()
+    Public Sub TheUserChosenInTheSelectorNamesTheNextSession()
         Dim main As FormMain = StartMain()
         main.MenuUsers.PerformClick()
         Dim selector As FormListItemSelector = Application.OpenForms.OfType(Of FormListItemSelector).Single
@@ -165,7 +165,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_AMeasurementAddedInTheEditorIsSaved()
+    Public Sub AMeasurementAddedInTheEditorIsSaved()
         Dim main As FormMain = StartMain()
         Answers.Answer(Of FormMeasurementEditor)(Sub(f)
                                                       f.TextBoxMeasurementName.Text = "新種目"
@@ -184,7 +184,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_AUserAddedInTheEditorIsSaved()
+    Public Sub AUserAddedInTheEditorIsSaved()
         Dim main As FormMain = StartMain()
         Answers.Answer(Of FormUserEditor)(Sub(f)
                                                f.TextBoxUserID.Text = "ID03"
@@ -202,7 +202,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_ADroppedFolderIsLoadedAndADroppedFileOpens()
+    Public Sub ADroppedFolderIsLoadedAndADroppedFileOpens()
         Dim folder As String = Path.Combine(DataFolder, "Saved")
         Directory.CreateDirectory(Path.Combine(folder, "20260102"))
         Dim one As String = Path.Combine(folder, "20260102", "one.csv")
@@ -221,7 +221,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_TheCameraSettingsListTheCameraAndKeepTheChoice()
+    Public Sub TheCameraSettingsListTheCameraAndKeepTheChoice()
         Dim main As FormMain = StartMain()
         Dim formats As Integer = 0
         Answers.Answer(Of FormCameraSettings)(Sub(f)
@@ -239,7 +239,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job12_ARecordingIsSavedBesideTheSession()
+    Public Sub ARecordingIsSavedBesideTheSession()
         Dim main As FormMain = StartMain()
         Answers.Answer(Of FormCameraSettings)(Sub(f)
                                                    Assert.True(Pump(Function() f.FlowLayoutPanel2.Controls.Count > 0))
@@ -260,7 +260,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job13_TheSaveButtonWritesAPictureOfTheView()
+    Public Sub TheSaveButtonWritesAPictureOfTheView()
         Dim form As New FormRecordsSetViewer(SampleSet(4))
         form.Show()
         Dim view As ControlRecordsSetViewer = form.Controls.OfType(Of ControlRecordsSetViewer).Single
@@ -279,7 +279,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job14_WindowsVersionAndExit()
+    Public Sub WindowsVersionAndExit()
         Dim main As FormMain = StartMain()
         ReceiveSession(main)
         main.MenuWindowAlign.PerformClick()
@@ -297,7 +297,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job15_ASentCommandReachesTheDeviceThenItsCallback()
+    Public Sub ASentCommandReachesTheDeviceThenItsCallback()
         Using device As New PtyDevice
             Dim port As New IO.Ports.SerialPort(device.PortName)
             port.Open()
